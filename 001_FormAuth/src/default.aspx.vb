@@ -1,0 +1,40 @@
+Imports System.Web
+Imports System.Web.Security
+Imports System.Web.UI.WebControls
+Imports System.Data.SqlClient
+
+Public Class _default
+	Inherits System.Web.UI.Page
+
+#Region " Web Form Designer Generated Code "
+
+	'This call is required by the Web Form Designer.
+	<System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+
+	End Sub
+
+	'NOTE: The following placeholder declaration is required by the Web Form Designer.
+	'Do not delete or move it.
+	Private designerPlaceholderDeclaration As System.Object
+
+	Private Sub Page_Init(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Init
+		'CODEGEN: This method call is required by the Web Form Designer
+		'Do not modify it using the code editor.
+		InitializeComponent()
+	End Sub
+
+#End Region
+
+	Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+		If HttpContext.Current.User.Identity.Name = "" Then
+			Response.Redirect("login.aspx")
+		Else
+			Response.Write("<h2><i>Hello " & HttpContext.Current.User.Identity.Name & "</i></h2>")
+		End If
+	End Sub
+
+	Private Sub Page_Unload(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Unload
+		FormsAuthentication.SignOut()
+	End Sub
+
+End Class
