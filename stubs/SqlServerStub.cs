@@ -128,19 +128,14 @@ class SqlServerStub
 	{
 		MemoryStream message = new MemoryStream();
 		byte[] header = new byte[8];
+		type = 0;
 		do
 		{
 			if (!Fill(stream, header))
-			{
-				type = 0;
 				return null;
-			}
 			byte[] body = new byte[(header[2] << 8 | header[3]) - 8];
 			if (!Fill(stream, body))
-			{
-				type = 0;
 				return null;
-			}
 			message.Write(body, 0, body.Length);
 		} while ((header[1] & 1) == 0);
 		type = header[0];
