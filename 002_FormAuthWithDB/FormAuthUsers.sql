@@ -1,5 +1,7 @@
 CREATE DATABASE FormAuthUsers
 GO
+CREATE LOGIN FormAuthWeb WITH PASSWORD = 'Fa7-r4JJJC38RYKDFxNH'
+GO
 USE FormAuthUsers
 GO
 CREATE TABLE Users (
@@ -12,6 +14,9 @@ CREATE PROCEDURE FindUser
 	@Password varchar(50)
 AS
 	SELECT COUNT(*) FROM Users WHERE Name = @Name AND Password = @Password
+GO
+CREATE USER FormAuthWeb FOR LOGIN FormAuthWeb
+GRANT EXECUTE ON FindUser TO FormAuthWeb
 GO
 INSERT INTO Users (Name, Password) VALUES ('alice', 'wonderland');
 INSERT INTO Users (Name, Password) VALUES ('bob', 'builder');

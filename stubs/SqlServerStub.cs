@@ -1,7 +1,8 @@
 // SQL Server stand-in for 002_FormAuthWithDB, as no SQL Server can be had on this host.
 // It loads the T-SQL script named on its command line into an in-memory SQLite database,
 // listens on 127.0.0.1:1433 and speaks the part of TDS 7.4 that System.Data.SqlClient needs to
-// call a stored procedure without encryption: PRELOGIN, LOGIN7 (any login is taken) and RPC
+// call a stored procedure without encryption: PRELOGIN, LOGIN7 (a login that the script creates,
+// with its password, is taken; any other is refused) and RPC
 // requests with varchar parameters, whose procedure's SELECT runs in SQLite with them bound.
 // Build: mcs -r:System.Data -r:Mono.Data.Sqlite SqlServerStub.cs; run: mono SqlServerStub.exe SCRIPT
 using System;
@@ -18,6 +19,7 @@ class SqlServerStub
 {
 	static readonly SqliteConnection db = new SqliteConnection("Data Source=:memory:");
 	static readonly Dictionary<string, string> procedures = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
+	static readonly Dictionary<string, string> logins = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
 	// The server's default collation, Latin1_General_CI_AS: varchar values travel in code page 1252.
 	static readonly byte[] collation = { 0x09, 0x04, 0xD0, 0x00, 0x34 };
 	static readonly Encoding varchar = Encoding.GetEncoding(1252);
@@ -29,9 +31,12 @@ class SqlServerStub
 		foreach (string batch in Regex.Split(File.ReadAllText(args[0]), @"^\s*GO\s*$", options | RegexOptions.Multiline))
 		{
 			Match procedure = Regex.Match(batch, @"^\s*CREATE\s+PROC(?:EDURE)?\s+(\w+).*?\bAS\b(.*)", options);
+			Match login = Regex.Match(batch, @"^\s*CREATE\s+LOGIN\s+(\w+)\s+WITH\s+PASSWORD\s*=\s*'([^']*)'", options);
 			if (procedure.Success)
 				procedures[procedure.Groups[1].Value] = procedure.Groups[2].Value;
-			else if (!Regex.IsMatch(batch, @"^\s*(CREATE\s+DATABASE\b|USE\b|$)", options))
+			else if (login.Success)
+				logins[login.Groups[1].Value] = login.Groups[2].Value;
+			else if (!Regex.IsMatch(batch, @"^\s*(CREATE\s+(DATABASE|USER)\b|USE\b|GRANT\b|$)", options))
 				new SqliteCommand(batch, db).ExecuteNonQuery();
 		}
 		TcpListener listener = new TcpListener(IPAddress.Loopback, 1433);
@@ -49,12 +54,26 @@ class SqlServerStub
 		using (NetworkStream stream = client.GetStream())
 		{
 			int type;
+			string refused;
 			for (byte[] message; (message = Receive(stream, out type)) != null; )
 			{
 				MemoryStream reply = new MemoryStream();
 				BinaryWriter w = new BinaryWriter(reply, Encoding.Unicode);
 				if (type == 0x12) // PRELOGIN: VERSION and ENCRYPTION (not supported), then the terminator
 					w.Write(new byte[] { 0, 0, 11, 0, 6, 1, 0, 17, 0, 1, 0xFF, 14, 0, 0, 0, 0, 0, 2 });
+				else if (type == 0x10 && (refused = Refused(message)) != null) // LOGIN7 refused: ERROR 18456, DONE with its error bit
+				{
+					w.Write((byte)0xAA);
+					w.Write((short)(4 + 1 + 1 + 2 + refused.Length * 2 + 1 + 1 + 4));
+					w.Write(18456);
+					w.Write(new byte[] { 1, 14 });
+					w.Write((short)refused.Length);
+					w.Write(refused.ToCharArray());
+					w.Write(new byte[] { 0, 0, 0, 0, 0, 0 }); // no server or procedure name, line 0
+					w.Write((byte)0xFD);
+					w.Write((short)2);
+					w.Write(new byte[10]);
+				}
 				else if (type == 0x10) // LOGIN7: ENVCHANGE collation, LOGINACK for TDS 7.4, DONE
 				{
 					w.Write(new byte[] { 0xE3, 8, 0, 7, 5 });
@@ -74,6 +93,23 @@ class SqlServerStub
 				Send(stream, reply.ToArray());
 			}
 		}
+	}
+
+	// LOGIN7's user name and password, whose bytes travel XORed with 0xA5 after their halves swap;
+	// null for a login that the script created, else the message that refuses it.
+	static string Refused(byte[] m)
+	{
+		string user = Encoding.Unicode.GetString(m, BitConverter.ToUInt16(m, 40), BitConverter.ToUInt16(m, 42) * 2);
+		byte[] password = new byte[BitConverter.ToUInt16(m, 46) * 2];
+		for (int i = 0; i < password.Length; i++)
+		{
+			int b = m[BitConverter.ToUInt16(m, 44) + i] ^ 0xA5;
+			password[i] = (byte)(b << 4 | b >> 4);
+		}
+		string expected;
+		if (logins.TryGetValue(user, out expected) && expected == Encoding.Unicode.GetString(password))
+			return null;
+		return "Login failed for user '" + user + "'.";
 	}
 
 	// An RPC request: the stored procedure's name and its varchar parameters, answered with the

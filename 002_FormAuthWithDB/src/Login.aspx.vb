@@ -27,7 +27,7 @@ Public Class WebForm1
     Private Sub btnLogin_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLogin.Click
         'Validate the user against a SQL Server database
         Dim conn As New SqlConnection _
-              ("server=localhost;database=FormAuthUsers;uid=sa;pwd=;")
+              (System.Configuration.ConfigurationManager.ConnectionStrings("FormAuthUsers").ConnectionString)
         Dim comm As New SqlCommand("FindUser", conn)
 
         Try
@@ -48,8 +48,11 @@ Public Class WebForm1
         comm.Parameters.Add(Pass)
 
         Dim returnValue As Integer
-        returnValue = CType(comm.ExecuteScalar(), Integer)
-        conn.Close()
+        Try
+            returnValue = CType(comm.ExecuteScalar(), Integer)
+        Finally
+            conn.Close()
+        End Try
 
         If returnValue > 0 Then
             FormsAuthentication.RedirectFromLoginPage(txtName.Text, False)
