@@ -70,9 +70,7 @@ class SqlServerStub
 					w.Write((short)refused.Length);
 					w.Write(refused.ToCharArray());
 					w.Write(new byte[] { 0, 0, 0, 0, 0, 0 }); // no server or procedure name, line 0
-					w.Write((byte)0xFD);
-					w.Write((short)2);
-					w.Write(new byte[10]);
+					Done(w, 0xFD, 2);
 				}
 				else if (type == 0x10) // LOGIN7: ENVCHANGE collation, LOGINACK for TDS 7.4, DONE
 				{
@@ -101,9 +99,10 @@ class SqlServerStub
 	{
 		string user = Encoding.Unicode.GetString(m, BitConverter.ToUInt16(m, 40), BitConverter.ToUInt16(m, 42) * 2);
 		byte[] password = new byte[BitConverter.ToUInt16(m, 46) * 2];
+		int at = BitConverter.ToUInt16(m, 44);
 		for (int i = 0; i < password.Length; i++)
 		{
-			int b = m[BitConverter.ToUInt16(m, 44) + i] ^ 0xA5;
+			int b = m[at + i] ^ 0xA5;
 			password[i] = (byte)(b << 4 | b >> 4);
 		}
 		string expected;
@@ -154,10 +153,12 @@ class SqlServerStub
 		Done(w, 0xFE);
 	}
 
-	static void Done(BinaryWriter w, byte token)
+	// A DONE-type token with its status (2: an error came before it) and no row count.
+	static void Done(BinaryWriter w, byte token, short status = 0)
 	{
 		w.Write(token);
-		w.Write(new byte[12]);
+		w.Write(status);
+		w.Write(new byte[10]);
 	}
 
 	static byte[] Receive(Stream stream, out int type)
