@@ -39,11 +39,11 @@ Public Class WebForm1
 
         comm.CommandType = CommandType.StoredProcedure
 
-        Dim Name As Object = New SqlParameter("@Name", SqlDbType.VarChar, 50)
+        Dim Name As New SqlParameter("@Name", SqlDbType.VarChar, 50)
         Name.Value = txtName.Text
         comm.Parameters.Add(Name)
 
-        Dim Pass As Object = New SqlParameter("@Password", SqlDbType.VarChar, 50)
+        Dim Pass As New SqlParameter("@Password", SqlDbType.VarChar, 50)
         Pass.Value = txtPassword.Text
         comm.Parameters.Add(Pass)
 
