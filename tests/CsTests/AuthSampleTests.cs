@@ -66,7 +66,8 @@ public class AuthSampleTests : IClassFixture<AuthSampleSite>
 			Visit(null));
 		Assert.StartsWith("<p><b>Name:</b> root</p><p><b>Authentication type:</b> Basic</p><p><b>Is authenticated:</b> True</p><p><b>Is admin:</b> False</p>",
 			Visit("root"));
-		Assert.Contains("<p><b>Name:</b> authsampleadmin</p>", Visit("authsampleadmin"));
-		Assert.Contains("<p><b>Is admin:</b> True</p>", Visit("authsampleadmin"));
+		string admin = Visit("authsampleadmin");
+		Assert.Contains("<p><b>Name:</b> authsampleadmin</p>", admin);
+		Assert.Contains("<p><b>Is admin:</b> True</p>", admin);
 	}
 }
